@@ -89,7 +89,7 @@ End Module
         Dim j As Integer
         Dim k As Integer
         Dim zrelativa As Double
-        Dim alfa As Byte = 200
+        Dim alfa As Byte = Me.mvarOpacidad
         k = Me.NumColores - 1
         ' Avoids dividing by a zero range.
         If Zmax = Zmin Then Return Me.MatColor(1)

@@ -38,11 +38,12 @@ Public Class ColorStructureTests
     End Sub
 
     <Fact>
-    Public Sub OpacidadSetsTheAlphaOfTheStops()
+    Public Sub OpacidadSetsTheAlphaOfTheScale()
         Dim T As ColorStructure = ColorStructure.DefaultStructure()
         T.Opacidad = 90
         Assert.Equal(90, CInt(T.Opacidad))
         Assert.Equal(90, CInt(T.GetColor(0, 1, 0).A))
         Assert.Equal(90, CInt(T.GetColor(1, 1, 0).A))
+        Assert.Equal(90, CInt(T.GetColor(0.2, 1, 0).A))
     End Sub
 End Class
