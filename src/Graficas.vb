@@ -87,10 +87,8 @@ End Module
         Dim differencialR, differencialG, differencialB As Double
         Dim R, G, B As Byte
         Dim j As Integer
-        Dim k As Integer
         Dim zrelativa As Double
         Dim alfa As Byte = Me.mvarOpacidad
-        k = Me.NumColores - 1
         ' Avoids dividing by a zero range.
         If Zmax = Zmin Then Return Me.MatColor(1)
         zrelativa = (z - Zmin) / (Zmax - Zmin)
@@ -102,7 +100,7 @@ End Module
             ' Picks the first stop at or above zrelativa. The colour is then blended linearly from
             ' the stop before it. In DefaultStructure, 0.2 falls halfway between 0.1 and 0.3,
             ' giving (0, 164, 132).
-            For j = 2 To k + 1
+            For j = 2 To Me.NumColores
                 If zrelativa <= Me.Zrel(j) Then Exit For
             Next
             differencialR = (CDbl(MatColor(j).R) - MatColor(j - 1).R) / (Zrel(j) - Zrel(j - 1))
