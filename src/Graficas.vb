@@ -88,7 +88,6 @@ End Module
         Dim R, G, B As Byte
         Dim j As Integer
         Dim zrelativa As Double
-        Dim alfa As Byte = Me.mvarOpacidad
         ' Avoids dividing by a zero range.
         If Zmax = Zmin Then Return Me.MatColor(1)
         zrelativa = (z - Zmin) / (Zmax - Zmin)
@@ -109,7 +108,7 @@ End Module
             R = MatColor(j - 1).R + differencialR * (zrelativa - Zrel(j - 1))
             G = MatColor(j - 1).G + differencialG * (zrelativa - Zrel(j - 1))
             B = MatColor(j - 1).B + differencialB * (zrelativa - Zrel(j - 1))
-            Return System.Drawing.Color.FromArgb(alfa, R, G, B)
+            Return System.Drawing.Color.FromArgb(Me.mvarOpacidad, R, G, B)
         End If
     End Function
     Public Shared Function DefaultStructure(Optional ByVal Opacity As Byte = 255) As ColorStructure
